@@ -50,7 +50,7 @@ Public Class connector
 #Region "Connect"
     Public Overrides Sub OnConnect()
         AddHandler GlobalAutentification.UserIn, AddressOf RefreshRights
-        Program.PrimaryWindow.ripSales.Groups.Add(grpTickets)
+        pos.Program.PrimaryWindow.ripSales.Groups.Add(grpTickets)
         grpTickets.ItemLinks.Add(btnNewPack)
 
         ' One submenu entry per pack type is built once at connect, so types added later do not
@@ -104,7 +104,7 @@ Public Class connector
         If c_journal Is Nothing OrElse c_journal.IsDisposed Then
             c_journal = New frmJournal
             With c_journal
-                .MdiParent = Program.PrimaryWindow
+                .MdiParent = pos.Program.PrimaryWindow
                 .Show()
             End With
         Else

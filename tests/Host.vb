@@ -1,0 +1,89 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports MySqlConnector
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the host stand-in as its Main does, on one UI thread, and each test's steps on that thread;
+''' resets the module's data between tests.
+''' </summary>
+Public Module Host
+    Private ReadOnly c_ready As New ManualResetEvent(False)
+    Private c_thread As Thread
+
+    Public Sub Run(action As Action)
+        SyncLock c_ready
+            If c_thread Is Nothing Then
+                c_thread = New Thread(
+                    Sub()
+                        pos.Program.Start("admin")
+                        AddHandler pos.Program.PrimaryWindow.Shown, Sub() c_ready.Set()
+                        Application.Run(pos.Program.PrimaryWindow)
+                    End Sub) With {.IsBackground = True}
+                c_thread.SetApartmentState(ApartmentState.STA)
+                c_thread.Start()
+                Assert.True(c_ready.WaitOne(60000), "the host did not start")
+            End If
+        End SyncLock
+        Dim err As Exception = Nothing
+        pos.Program.PrimaryWindow.Invoke(
+            Sub()
+                Try
+                    action()
+                Catch ex As Exception
+                    err = ex
+                End Try
+            End Sub)
+        If err IsNot Nothing Then ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    ''' <summary>A clean start: no packs, locks or layouts, the seed's rights, admin logged in, no windows open.</summary>
+    Public Sub Reset(action As Action)
+        Run(Sub()
+                For Each f As Form In pos.Program.PrimaryWindow.MdiChildren
+                    f.Close()
+                Next
+                Sql("DELETE FROM TicketPacks; DELETE FROM TicketLocks; DELETE FROM TicketTemplatesAssign; DELETE FROM Rights WHERE rgtLogin <> 'admin' OR rgtName NOT LIKE 'tick%';" &
+                    "REPLACE INTO Rights VALUES ('admin','tick_create','True'),('admin','tick_journal','True'),('admin','tick_anydevision','True'),('admin','tick_lock','True'),('admin','tick_changetemplate','True')")
+                pos.Program.LogIn("admin")
+                action()
+            End Sub)
+    End Sub
+
+    ''' <summary>Test SQL; values go in as @p0, @p1 and so on.</summary>
+    Public Function Sql(text As String, ParamArray values() As Object) As Object
+        Using c As New MySqlConnection(services.Session.ConnectionString), cmd As New MySqlCommand(text, c)
+            c.Open()
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Sub SetRight(name As String, value As String)
+        Sql("REPLACE INTO Rights VALUES ('admin', @p0, @p1)", name, value)
+    End Sub
+
+    Public Function Windows(Of T As Form)() As T()
+        Return pos.Program.PrimaryWindow.MdiChildren.OfType(Of T).ToArray
+    End Function
+
+    ''' <summary>What a person does with the mouse or keys on a grid, raised through the grid's own handlers.</summary>
+    Public Sub Fire(view As DataGridView, method As String, e As EventArgs)
+        GetType(DataGridView).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(view, {e})
+    End Sub
+
+    Public Function View(grid As Control) As DataGridView
+        Return grid.Controls.OfType(Of DataGridView).Single
+    End Function
+
+    ''' <summary>A new pack of the type, saved by the module's own code.</summary>
+    Public Function NewPack(type As Integer, Optional devision As Integer = 1) As TicketPacks
+        Dim p As New TicketPacks(0) With {.Type = type, .Devision = devision}
+        Assert.True(p.Save())
+        Return p
+    End Function
+End Module
