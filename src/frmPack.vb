@@ -9,6 +9,8 @@ Public Class frmPack
         LoadItems()
         MdiParent = pos.Program.PrimaryWindow
         Show()
+        AddHandler GlobalBarcode.BarcodeData, AddressOf OnBarcode
+        AddHandler FormClosed, Sub() RemoveHandler GlobalBarcode.BarcodeData, AddressOf OnBarcode
     End Sub
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         Close()
@@ -229,9 +231,9 @@ Public Class frmPack
             For Each gd As String In bd.Goods
                 Dim gp As Double = dv.GetWarehousePrice(CInt(gd))
                 Dim askactual As Boolean = False
+                Dim gfr As New shop.GoodData(CInt(gd))
+                If gp = 0 Then gp = gfr.SalePrice
                 If chkIgnoreActual.Checked Then
-                    Dim gfr As New shop.GoodData(CInt(gd))
-                    If gp = 0 Then gp = gfr.SalePrice
                     If bd.Barcode.StartsWith("NT") And bd.Barcode.Length = 12 Then
                         Dim pv As Integer = CInt(bd.Barcode.Split("/".ToCharArray).Last)
                         If pv = gfr.PriceVersion Then
@@ -239,7 +241,7 @@ Public Class frmPack
                         End If
                     End If
                 End If
-                If askactual Then
+                If Not askactual Then
                     bd.Handled = True
                     browser_InsertGood(CInt(gd), 1, c_pack.Devision, False, gp, New shop.ExtInsertGoodInformation)
                 End If

@@ -27,6 +27,8 @@ Public Class frmPackPriceList
         LoadItems()
         MdiParent = soldaro.pos.Program.PrimaryWindow
         Show()
+        AddHandler pos.GlobalBarcode.BarcodeData, AddressOf OnBarcode
+        AddHandler FormClosed, Sub() RemoveHandler pos.GlobalBarcode.BarcodeData, AddressOf OnBarcode
         ' Cleared only after Show, so events raised while the form first appears do not save the
         ' pack either.
         c_loading = False
@@ -276,18 +278,6 @@ Public Class frmPackPriceList
                 cmd &= String.Format("insert into [dbo].[TicketTemplatesAssign] ([titGood], [titDevision], [titTemplete]) {0}select tvCode, {1}, {2} from Goods where tvCode in ({3})", vbNewLine, c_pack.Devision, tti.ID, sel)
             End If
             program.Session.Execute(cmd, False, Nothing)
-            If program.Session.LastException Is Nothing Then
-                For Each dr As Xceed.Grid.DataRow In grdItems.SelectedRows
-                    With dr.Cells("itmTemplate")
-                        .Value = tti.Name
-                        If tti.ID > 0 Then
-                            .ResetForeColor()
-                        Else
-                            .ForeColor = Color.Gray
-                        End If
-                    End With
-                Next
-            End If
         End If
     End Sub
     Private Sub LockPacketInterface()

@@ -87,3 +87,50 @@ Public Module Host
         Return p
     End Function
 End Module
+
+''' <summary>What a person sees and does in the module's windows.</summary>
+Public Module Screen
+    ''' <summary>Answers the next dialog of the type, once it is open, as a person would.</summary>
+    Public Sub Answer(Of T As Form)(handler As Action(Of T))
+        Dim tm As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tm.Tick,
+            Sub()
+                Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault
+                If f Is Nothing OrElse Not f.Visible Then Return
+                tm.Stop()
+                handler(f)
+            End Sub
+        tm.Start()
+    End Sub
+
+    Public Function Codes(grid As Xceed.Grid.GridControl) As Integer()
+        Return grid.DataRows.Select(Function(r) CInt(r.Cells("itmCode").Value)).ToArray
+    End Function
+
+    Public Function Cell(grid As Xceed.Grid.GridControl, code As Integer, field As String) As Xceed.Grid.DataCell
+        Return grid.DataRows.First(Function(r) CInt(r.Cells("itmCode").Value) = code).Cells(field)
+    End Function
+
+    Public Sub SelectRows(grid As Xceed.Grid.GridControl, ParamArray codes() As Integer)
+        View(grid).ClearSelection()
+        For Each r As Xceed.Grid.DataRow In grid.DataRows.Where(Function(x) codes.Contains(CInt(x.Cells("itmCode").Value)))
+            View(grid).Rows.Cast(Of DataGridViewRow).First(Function(g) g.Tag Is r).Selected = True
+        Next
+    End Sub
+
+    ''' <summary>A double-click on the good in the editor's goods browser.</summary>
+    Public Sub Pick(browser As shop.ctrlBrowserGoods, code As Integer)
+        Dim lst As DataGridView = DirectCast(browser.Controls.Find("lstGoods", True)(0), DataGridView)
+        Dim row As Integer = lst.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("tvCode").Value) = code).Index
+        Fire(lst, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row))
+    End Sub
+
+    Public Function Entries(pack As Integer) As Integer
+        Return CInt(Sql("SELECT COUNT(*) FROM TicketPackEntry WHERE tiePack = @p0", pack))
+    End Function
+
+    Public Function Text(f As Form, name As String) As String
+        Dim c As Control = f.Controls.Find(name, True)(0)
+        Return If(TypeOf c Is ListBox, String.Join(";", DirectCast(c, ListBox).Items.Cast(Of Object)), c.Text)
+    End Function
+End Module
