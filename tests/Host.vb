@@ -72,8 +72,13 @@ Public Module Host
     End Function
 
     ''' <summary>What a person does with the mouse or keys on a grid, raised through the grid's own handlers.</summary>
-    Public Sub Fire(view As DataGridView, method As String, e As EventArgs)
-        GetType(DataGridView).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(view, {e})
+    Public Sub Fire(target As Control, method As String, e As EventArgs)
+        target.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>A click on an item of the menu, as the menu reports it.</summary>
+    Public Sub Choose(menu As ToolStrip, text As String)
+        Fire(menu, "OnItemClicked", New ToolStripItemClickedEventArgs(menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = text)))
     End Sub
 
     Public Function View(grid As Control) As DataGridView
