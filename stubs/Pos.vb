@@ -31,7 +31,7 @@ Namespace soldaro.pos
                     m.OnConnect()
                 End If
             Next
-            Program.LogIn(login)
+            GlobalAutentification.OnUserIn(Session)
         End Sub
 
         Public Shared Sub LogIn(login As String)

@@ -148,32 +148,18 @@ Namespace Xceed.Grid
         End Sub
 
         Friend Sub OnEditLeft(cell As DataCell)
-            c_value = cell.Value
             RaiseEvent EditLeft(cell, New EditLeftEventArgs)
         End Sub
     End Class
 
     Public Class DataCellCollection
-        Implements IEnumerable(Of DataCell)
-        Private ReadOnly c_cells As New List(Of DataCell)
+        Inherits ObjectModel.Collection(Of DataCell)
 
-        Public Sub Add(cell As DataCell)
-            c_cells.Add(cell)
-        End Sub
-
-        Default Public ReadOnly Property Item(fieldName As String) As DataCell
+        Default Public Overloads ReadOnly Property Item(fieldName As String) As DataCell
             Get
-                Return c_cells.Find(Function(c) c.FieldName = fieldName)
+                Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of DataCell) Implements IEnumerable(Of DataCell).GetEnumerator
-            Return c_cells.GetEnumerator
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class DataRow
@@ -260,35 +246,28 @@ Namespace Xceed.Grid
         End Property
     End Class
 
+    ''' <summary>The grid's columns; each column added shows at once.</summary>
     Public Class ColumnCollection
-        Implements IEnumerable(Of Column)
-        Private ReadOnly c_columns As New List(Of Column)
+        Inherits ObjectModel.Collection(Of Column)
         Private ReadOnly c_view As DataGridView
 
         Friend Sub New(view As DataGridView)
             c_view = view
         End Sub
 
-        Public Sub Add(column As Column)
-            c_columns.Add(column)
-            c_view.Columns.Add(column.GridColumn)
+        Protected Overrides Sub InsertItem(index As Integer, item As Column)
+            MyBase.InsertItem(index, item)
+            c_view.Columns.Add(item.GridColumn)
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of Column) Implements IEnumerable(Of Column).GetEnumerator
-            Return c_columns.GetEnumerator
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
+    ''' <summary>The rows whose edit has ended, that is, the rows in the grid.</summary>
     Public Class DataRowCollection
-        Implements IEnumerable(Of DataRow)
+        Inherits ObjectModel.ReadOnlyCollection(Of DataRow)
         Private ReadOnly c_grid As GridControl
-        Friend ReadOnly Rows As New List(Of DataRow)
 
         Friend Sub New(grid As GridControl)
+            MyBase.New(New List(Of DataRow))
             c_grid = grid
         End Sub
 
@@ -296,18 +275,14 @@ Namespace Xceed.Grid
             Return New DataRow(c_grid)
         End Function
 
-        Public Sub Clear()
-            Rows.Clear()
-            c_grid.View.Rows.Clear()
+        Friend Sub Add(row As DataRow)
+            Items.Add(row)
         End Sub
 
-        Public Function GetEnumerator() As IEnumerator(Of DataRow) Implements IEnumerable(Of DataRow).GetEnumerator
-            Return Rows.GetEnumerator
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
+        Public Sub Clear()
+            Items.Clear()
+            c_grid.View.Rows.Clear()
+        End Sub
     End Class
 
     Public Class GridControl
@@ -358,7 +333,7 @@ Namespace Xceed.Grid
             row.GridRow = View.Rows(View.Rows.Add())
             row.GridRow.Tag = row
             If row.Height < DataRowTemplate?.MinHeight Then row.GridRow.Height = DataRowTemplate.MinHeight
-            DataRows.Rows.Add(row)
+            DataRows.Add(row)
         End Sub
 
         ''' <summary>Hands a data cell's event to the template cell of its column, the data cell as sender.</summary>

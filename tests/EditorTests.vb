@@ -1,20 +1,15 @@
 Imports soldaro.pos
 
 Public Class EditorTests
-    Private Shared Function Open(p As TicketPacks) As frmPack
-        p.Open()
-        Return Windows(Of frmPack).Last
-    End Function
-
     Private Shared Function Filled(ParamArray codes() As Integer) As frmPack
-        Dim f = Open(NewPack(0))
+        Dim f = Open(Of frmPack)(NewPack(0))
         For Each c In codes
             Pick(f.browser, c)
         Next
         Return f
     End Function
 
-    Private Shared Function PackOf(f As frmPack) As Integer
+    Private Shared Function NewestPack() As Integer
         Return CInt(Sql("SELECT MAX(tipID) FROM TicketPacks"))
     End Function
 
@@ -26,7 +21,7 @@ Public Class EditorTests
     Public Sub Browser_AddsEntryWithBrowserPrice_RaisingCountOfListedGoodWithNoDuplicates()
         Reset(Sub()
                   Dim f = Filled(1, 2, 1)
-                  Assert.Equal("1:2:330.00,2:1:180.00", Stored(PackOf(f)))
+                  Assert.Equal("1:2:330.00,2:1:180.00", Stored(NewestPack()))
                   Assert.Equal({1, 2}, Codes(f.grdItems))
                   Assert.Equal(2, Cell(f.grdItems, 1, "itmCount").Value)
                   Assert.Equal("Фильтр масляный", Cell(f.grdItems, 1, "itmName").Value)
@@ -37,14 +32,14 @@ Public Class EditorTests
     Public Sub Browser_SavesNewPackFirst_AndAddsNothingToPrintedPack()
         Reset(Sub()
                   Dim p As New TicketPacks(0)
-                  Dim f = Open(p)
+                  Dim f = Open(Of frmPack)(p)
                   Pick(f.browser, 3)
                   Assert.False(p.IsNew)
                   Assert.Equal("3:1:6300.00", Stored(p.ID))
                   Dim printed = NewPack(0)
                   printed.Closed = Now
                   printed.Save()
-                  Pick(Open(printed).browser, 3)
+                  Pick(Open(Of frmPack)(printed).browser, 3)
                   Assert.Equal(0, Entries(printed.ID))
               End Sub)
     End Sub
@@ -52,17 +47,17 @@ Public Class EditorTests
     <Fact>
     Public Sub Scanner_AddsScannedGoods_SkippingCurrentPriceTagsWhenIgnored()
         Reset(Sub()
-                  Dim f = Open(NewPack(0))
+                  Dim f = Open(Of frmPack)(NewPack(0))
                   GlobalBarcode.Scan("4600000000011")
                   GlobalBarcode.Scan("NT000002/001")
                   GlobalBarcode.Scan("NT000005/004")
-                  Assert.Equal("1:1:330.00,5:1:420.00", Stored(PackOf(f)))
+                  Assert.Equal("1:1:330.00,5:1:420.00", Stored(NewestPack()))
                   f.chkIgnoreActual.Checked = False
                   GlobalBarcode.Scan("NT000002/001")
                   Assert.Equal({1, 5, 2}, Codes(f.grdItems))
                   f.Close()
                   GlobalBarcode.Scan("4600000000035")
-                  Assert.Equal(3, Entries(PackOf(f)))
+                  Assert.Equal(3, Entries(NewestPack()))
               End Sub)
     End Sub
 
@@ -89,10 +84,10 @@ Public Class EditorTests
                   printed.Closed = #3/1/2026#
                   printed.Save()
                   Sql("INSERT INTO TicketLocks VALUES (1, 4), (3, 5)")
-                  Dim g = Open(NewPack(0))
+                  Dim g = Open(Of frmPack)(NewPack(0))
                   ui.QueueAnswer(True)
                   g.btnLoadChanged.PerformClick()
-                  Assert.Equal("3:1:6300.00,5:1:420.00", Stored(PackOf(g)))
+                  Assert.Equal("3:1:6300.00,5:1:420.00", Stored(NewestPack()))
                   Assert.Equal(5, CInt(Sql("SELECT tieVersion FROM TicketPackEntry WHERE tieGood = 5")))
               End Sub)
     End Sub
@@ -103,10 +98,10 @@ Public Class EditorTests
                   Dim f = Filled(1, 2)
                   ui.QueueAnswer(False)
                   f.btnClear.PerformClick()
-                  Assert.Equal(2, Entries(PackOf(f)))
+                  Assert.Equal(2, Entries(NewestPack()))
                   ui.QueueAnswer(True)
                   f.btnClear.PerformClick()
-                  Assert.Equal(0, Entries(PackOf(f)))
+                  Assert.Equal(0, Entries(NewestPack()))
                   Assert.Empty(f.grdItems.DataRows)
               End Sub)
     End Sub
@@ -120,7 +115,7 @@ Public Class EditorTests
                   Assert.Equal({2}, Codes(f.grdItems))
                   View(f.grdItems).CurrentCell = View(f.grdItems).Rows(0).Cells(0)
                   Fire(View(f.grdItems), "OnKeyUp", New KeyEventArgs(Keys.Delete))
-                  Assert.Equal(0, Entries(PackOf(f)))
+                  Assert.Equal(0, Entries(NewestPack()))
               End Sub)
     End Sub
 
@@ -175,7 +170,7 @@ Public Class EditorTests
                   For Each n In {5, 0}
                       v.Rows(0).Cells(col).Value = n
                       Fire(v, "OnCellEndEdit", New DataGridViewCellEventArgs(col, 0))
-                      Assert.Equal("1:" & Math.Max(n, 1) & ":330.00", Stored(PackOf(f)))
+                      Assert.Equal("1:" & Math.Max(n, 1) & ":330.00", Stored(NewestPack()))
                   Next
                   Assert.Equal(1, v.Rows(0).Cells(col).Value)
               End Sub)
@@ -188,7 +183,7 @@ Public Class EditorTests
                   SelectRows(f.grdItems, 1, 3)
                   ui.QueueAnswer(True)
                   f.btnPrint.PerformClick()
-                  Dim pack = PackOf(f)
+                  Dim pack = NewestPack()
                   Assert.Equal("1:1:330.00,3:1:6300.00", Stored(pack))
                   Dim rep = Windows(Of services.Reporting.frmReport).Single
                   Assert.Equal("repTickets.rpt", Text(rep, "lblReport"))

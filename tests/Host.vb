@@ -71,6 +71,12 @@ Public Module Host
         Return pos.Program.PrimaryWindow.MdiChildren.OfType(Of T).ToArray
     End Function
 
+    ''' <summary>Opens the pack in its editor, as the module does, and gives the editor.</summary>
+    Public Function Open(Of T As Form)(p As TicketPacks) As T
+        p.Open()
+        Return Windows(Of T).Last
+    End Function
+
     ''' <summary>What a person does with the mouse or keys on a grid, raised through the grid's own handlers.</summary>
     Public Sub Fire(target As Control, method As String, e As EventArgs)
         target.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(target, {e})

@@ -1,16 +1,11 @@
 Imports soldaro.pos
 
 Public Class PriceListTests
-    Private Shared Function Open(p As TicketPacks) As frmPackPriceList
-        p.Open()
-        Return Windows(Of frmPackPriceList).Last
-    End Function
-
     <Fact>
     Public Sub Settings_AreSavedAtEachChange_AndShownAgain_NamesWithoutRemovedWords()
         Reset(Sub()
                   Dim p = NewPack(1)
-                  Dim f = Open(p)
+                  Dim f = Open(Of frmPackPriceList)(p)
                   Assert.Equal("Прайс-лист", f.txtTitle.Text)
                   f.txtTitle.Text = "Акция"
                   f.txtExclude.Text = "МАСЛЯНЫЙ"
@@ -19,7 +14,7 @@ Public Class PriceListTests
                   Dim r As New TicketPacks(p.ID)
                   Assert.Equal({"Акция", "МАСЛЯНЫЙ", "True", "1"}, {"pricetitle", "exclude", "nohead", "template"}.Select(Function(n) r.GetEx(n)))
                   f.Close()
-                  Dim g = Open(r)
+                  Dim g = Open(Of frmPackPriceList)(r)
                   Assert.Equal({"Акция", "МАСЛЯНЫЙ"}, {g.txtTitle.Text, g.txtExclude.Text})
                   Assert.True(g.chkHideHead.Checked)
                   Assert.Equal(1, g.cmbTemplate.SelectedIndex)
@@ -32,7 +27,7 @@ Public Class PriceListTests
     Public Sub PriceList_AddsByBrowserAndScanner_AssignsLayout_PrintsByLayout()
         Reset(Sub()
                   Dim p = NewPack(1)
-                  Dim f = Open(p)
+                  Dim f = Open(Of frmPackPriceList)(p)
                   Pick(f.browser, 2)
                   GlobalBarcode.Scan("NT000003/003")
                   Assert.Equal({2, 3}, Codes(f.grdItems))
