@@ -432,6 +432,7 @@ Partial Class frmPack
         'chkIgnoreActual
         '
         Me.chkIgnoreActual.Checked = True
+        Me.chkIgnoreActual.CheckOnClick = True
         Me.chkIgnoreActual.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkIgnoreActual.Name = "chkIgnoreActual"
         Me.chkIgnoreActual.Size = New System.Drawing.Size(270, 22)
@@ -440,6 +441,7 @@ Partial Class frmPack
         'chkNoDublicate
         '
         Me.chkNoDublicate.Checked = True
+        Me.chkNoDublicate.CheckOnClick = True
         Me.chkNoDublicate.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkNoDublicate.Name = "chkNoDublicate"
         Me.chkNoDublicate.Size = New System.Drawing.Size(270, 22)

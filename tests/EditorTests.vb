@@ -18,13 +18,16 @@ Public Class EditorTests
     End Function
 
     <Fact>
-    Public Sub Browser_AddsEntryWithBrowserPrice_RaisingCountOfListedGoodWithNoDuplicates()
+    Public Sub Browser_AddsEntryWithBrowserPrice_RaisingCountOfListedGoodWithNoDuplicates_ReplacingItWithout()
         Reset(Sub()
                   Dim f = Filled(1, 2, 1)
                   Assert.Equal("1:2:330.00,2:1:180.00", Stored(NewestPack()))
                   Assert.Equal({1, 2}, Codes(f.grdItems))
                   Assert.Equal(2, Cell(f.grdItems, 1, "itmCount").Value)
                   Assert.Equal("Фильтр масляный", Cell(f.grdItems, 1, "itmName").Value)
+                  f.chkNoDublicate.PerformClick()
+                  Pick(f.browser, 1)
+                  Assert.Equal("1:1:330.00,2:1:180.00", Stored(NewestPack()))
               End Sub)
     End Sub
 
@@ -52,7 +55,7 @@ Public Class EditorTests
                   GlobalBarcode.Scan("NT000002/001")
                   GlobalBarcode.Scan("NT000005/004")
                   Assert.Equal("1:1:330.00,5:1:420.00", Stored(NewestPack()))
-                  f.chkIgnoreActual.Checked = False
+                  f.chkIgnoreActual.PerformClick()
                   GlobalBarcode.Scan("NT000002/001")
                   Assert.Equal({1, 5, 2}, Codes(f.grdItems))
                   f.Close()
