@@ -1,10 +1,6 @@
 Imports DevExpress.XtraBars
 
 Public Class ConnectTests
-    Private Shared Function Group() As Ribbon.RibbonPageGroup
-        Return pos.Program.PrimaryWindow.ripSales.Groups.Single(Function(g) g.Text = "Ценники")
-    End Function
-
     <Fact>
     Public Sub Connect_AddsGroupWithPackTypesAndJournal_AndRegistersRights()
         Reset(Sub()

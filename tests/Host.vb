@@ -114,6 +114,11 @@ Public Module Screen
         tm.Start()
     End Sub
 
+    ''' <summary>The module's group on the host's Sales ribbon page.</summary>
+    Public Function Group() As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+        Return pos.Program.PrimaryWindow.ripSales.Groups.Single(Function(g) g.Text = "Ценники")
+    End Function
+
     Public Function Codes(grid As Xceed.Grid.GridControl) As Integer()
         Return grid.DataRows.Select(Function(r) CInt(r.Cells("itmCode").Value)).ToArray
     End Function

@@ -3,7 +3,7 @@ Imports soldaro.shop
 
 Public Class JournalTests
     Private Shared Function Button(caption As String) As BarItem
-        Dim links = pos.Program.PrimaryWindow.ripSales.Groups.Single(Function(g) g.Text = "Ценники").ItemLinks
+        Dim links = Group().ItemLinks
         Return links.Concat(DirectCast(links(0), BarSubItem).ItemLinks).Single(Function(l) l.Caption = caption)
     End Function
 
