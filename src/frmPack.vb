@@ -91,6 +91,13 @@ Public Class frmPack
         End With
         Dim pid As Integer = Program.Session.ExecuteScalar($"delete from [dbo].[TicketPackEntry] where tieGood = {goodid} and tiePack = {c_pack.ID}{vbCrLf}insert into [dbo].[TicketPackEntry] {sql.InsertData}{vbCrLf}select @@identity")
         If (Program.Session.LastException Is Nothing) Then
+            ' The entry replaced above leaves the grid too.
+            For Each pr As Xceed.Grid.DataRow In grdItems.DataRows
+                If pr.Cells("itmCode").Value = goodid Then
+                    pr.Remove()
+                    Exit For
+                End If
+            Next
             With grdItems.DataRows.AddNew
                 .Tag = pid
                 .Cells("itmCode").Value = goodid

@@ -150,6 +150,13 @@ Public Class frmPackPriceList
         ' returns the new tieID for the row Tag.
         Dim res As Integer = program.Session.ExecuteScalar(String.Format("delete from [dbo].[TicketPackEntry] where tieGood = {0} and tiePack = {1}{2}insert into [dbo].[TicketPackEntry] {3}{4}select @@identity", goodid, c_pack.ID, vbNewLine, qIns.InsertData, vbNewLine), False, Nothing)
         If program.Session.LastException Is Nothing Then
+            ' The entry replaced above leaves the grid too.
+            For Each dr As Xceed.Grid.DataRow In grdItems.DataRows
+                If dr.Cells("itmCode").Value = goodid Then
+                    dr.Remove()
+                    Exit For
+                End If
+            Next
             With grdItems.DataRows.AddNew
                 .Tag = res
                 .Cells("itmCode").Value = goodid

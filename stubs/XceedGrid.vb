@@ -197,6 +197,14 @@ Namespace Xceed.Grid
             Next
         End Sub
 
+        ''' <summary>Takes the row out of the grid.</summary>
+        Public Sub Remove()
+            If GridRow Is Nothing Then Return
+            c_grid.DataRows.Remove(Me)
+            GridRow.DataGridView.Rows.Remove(GridRow)
+            GridRow = Nothing
+        End Sub
+
         Public Sub BringIntoView()
             If GridRow Is Nothing Then Return
             GridRow.DataGridView.FirstDisplayedScrollingRowIndex = GridRow.Index
@@ -277,6 +285,10 @@ Namespace Xceed.Grid
 
         Friend Sub Add(row As DataRow)
             Items.Add(row)
+        End Sub
+
+        Friend Sub Remove(row As DataRow)
+            Items.Remove(row)
         End Sub
 
         Public Sub Clear()

@@ -28,6 +28,7 @@ Public Class EditorTests
                   f.chkNoDublicate.PerformClick()
                   Pick(f.browser, 1)
                   Assert.Equal("1:1:330.00,2:1:180.00", Stored(NewestPack()))
+                  Assert.Equal({2, 1}, Codes(f.grdItems))
               End Sub)
     End Sub
 

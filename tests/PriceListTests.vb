@@ -29,6 +29,7 @@ Public Class PriceListTests
                   Dim p = NewPack(1)
                   Dim f = Open(Of frmPackPriceList)(p)
                   Pick(f.browser, 2)
+                  Pick(f.browser, 2)
                   GlobalBarcode.Scan("NT000003/003")
                   Assert.Equal({2, 3}, Codes(f.grdItems))
                   Assert.Equal("6300.00", CStr(Sql("SELECT tiePrice FROM TicketPackEntry WHERE tieGood = 3")))
