@@ -22,6 +22,7 @@ Partial Class frmPack
     'Не изменяйте ее в редакторе исходного кода.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPack))
         Me.toolPrimary = New System.Windows.Forms.ToolStrip()
         Me.btnClose = New System.Windows.Forms.ToolStripButton()
@@ -63,12 +64,12 @@ Partial Class frmPack
         Me.cellColumnManagerRow1Column15 = New Xceed.Grid.ColumnManagerCell()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.browser = New soldaro.shop.ctrlBrowserGoods()
-        Me.BarManager1 = New DevExpress.XtraBars.BarManager()
+        Me.BarManager1 = New DevExpress.XtraBars.BarManager(Me.components)
         Me.barDockControlTop = New DevExpress.XtraBars.BarDockControl()
         Me.barDockControlBottom = New DevExpress.XtraBars.BarDockControl()
         Me.barDockControlLeft = New DevExpress.XtraBars.BarDockControl()
         Me.barDockControlRight = New DevExpress.XtraBars.BarDockControl()
-        Me.ctxRow = New System.Windows.Forms.ContextMenuStrip()
+        Me.ctxRow = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.btnDelete = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnLock = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
