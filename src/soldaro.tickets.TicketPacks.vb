@@ -28,13 +28,12 @@ Public Class TicketPacks
     Private c_tipAuthor As String = program.Session.CurrentLogin.Login
     Private c_tipDevision As Integer = shop.DevisionServices.CurrentDevision.ID
     ''' <summary>
-    ''' Date.MinValue is kept when the tipClosed column is NULL, and SaveSQL writes it back as is.
+    ''' Date.MinValue stands for a NULL tipClosed column, and SaveSQL writes it back as is.
     ''' </summary>
     Private c_tipClosed As Date = Date.MinValue
 
     ''' <summary>
-    ''' Root element must be "data" for GetEx and SetEx to work. It stays Nothing when an id lookup
-    ''' finds no row.
+    ''' Root element must be "data" for GetEx and SetEx to work.
     ''' </summary>
     Private c_tipEx As XmlDocument
 
@@ -159,7 +158,9 @@ Public Class TicketPacks
         ' LoadXml throws on malformed markup, which leaves c_Loading True.
         c_tipEx.LoadXml(reader("tipEx"))
 
-        If Not IsDBNull(reader("tipClosed")) Then c_tipClosed = reader("tipClosed")
+        If Not IsDBNull(reader("tipClosed")) Then c_tipClosed = reader("tipClosed") Else c_tipClosed = Date.MinValue
+        ' The object now holds the row as stored, so edits discarded by Reload no longer count.
+        c_Changed = False
 
         ' Cleared last, so a load that throws keeps the setters silent.
         c_Loading = False
@@ -218,8 +219,14 @@ Public Class TicketPacks
             c_tipEx.LoadXml("<data />")
         Else
             Dim reader As SessionReader = program.Session.ExecuteReader(String.Format("SELECT * FROM [TicketPacks] WHERE tipID = {0}", id), False, connection)
-            ' When no row matches, the defaults remain and the object is still not IsNew.
-            If reader.Read Then LoadInfo(reader)
+            ' When no row matches, the object is a new record with an empty data document.
+            If reader.Read Then
+                LoadInfo(reader)
+            Else
+                c_IsNew = True
+                c_tipEx = New XmlDocument
+                c_tipEx.LoadXml("<data />")
+            End If
             reader.Close()
         End If
     End Sub
