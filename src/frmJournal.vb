@@ -78,7 +78,7 @@ Public Class frmJournal
         Dim _pack As TicketPacks = New TicketPacks(CInt(sender.ParentRow.Tag), Nothing)
         ' Closed still holds the default Date only while the package is unprinted; any other value
         ' means it was printed after the list loaded.
-        If _pack.Closed <> #12:00:00 AM# Then
+        If _pack.Closed <> Date.MinValue Then
             UI.Alert("Пакет был уже распечатан другим пользователем. Обновите список", Nothing)
             Exit Sub
         End If
