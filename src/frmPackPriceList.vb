@@ -220,7 +220,7 @@ Public Class frmPackPriceList
         Next
     End Sub
 
-    Private Sub frmPack_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmPackPriceList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadTemplates()
         btnLock.Enabled = pos.Rights.GetRight("tick_lock") = "True"
     End Sub
