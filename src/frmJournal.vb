@@ -20,11 +20,11 @@ Public Class frmJournal
 
     Private Sub SetFilter()
         ' Прочитаем права доступа к складу
-        Dim _allow_any_warehouse As Boolean = Rights.GetRight("tick_anydevision") = "True"
+        Dim _current_devision_only As Boolean = Rights.GetRight("tick_anydevision") = "True"
 
-        ' Если не разрешен полный доступ, то 
-        ' ограничим складом текущего отдела
-        If Not _allow_any_warehouse Then
+        ' Если доступ не ограничен текущим отделом, то
+        ' покажем пакеты всех отделов его склада
+        If Not _current_devision_only Then
             c_filter(1) = String.Format("otdWarehouse={0}", DevisionServices.CurrentDevision.Warehouse)
         Else
             c_filter(1) = String.Format("otdID = {0}", DevisionServices.CurrentDevision.ID)
