@@ -47,14 +47,14 @@ Public Class frmJournal
             _rw = grdItems.DataRows.AddNew
 
             ' Tag keeps the raw tipID, which ShowPack and btnDelete read back.
-            _rw.Tag = rs.Item("tipID")
-            _rw.Cells.Item("itmID").Value = CInt(rs("tipID"))
+            _rw.Tag = rs("tipID")
+            _rw.Cells("itmID").Value = CInt(rs("tipID"))
             ' Определяем тип пакета
-            Dim _PackType As PackType = CType(PackType.Types.Item(CStr(rs("tipType"))), PackType)
-            _rw.Cells.Item("itmType").Value = _PackType.Name
-            _rw.Cells.Item("itmDevision").Value = CStr(rs("otdName"))
-            _rw.Cells.Item("itmDate").Value = CDate(rs("tipDate"))
-            _rw.Cells.Item("itmAuthor").Value = CStr(rs("mngName"))
+            Dim _PackType As PackType = PackType.Types(CStr(rs("tipType")))
+            _rw.Cells("itmType").Value = _PackType.Name
+            _rw.Cells("itmDevision").Value = CStr(rs("otdName"))
+            _rw.Cells("itmDate").Value = CDate(rs("tipDate"))
+            _rw.Cells("itmAuthor").Value = CStr(rs("mngName"))
 
             _rw.EndEdit()
         Loop

@@ -195,7 +195,7 @@ Public Class frmPack
     End Sub
     Private Sub ctxRow_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ctxRow.ItemClicked
         If TypeOf e.ClickedItem.Tag Is TicketTemplate Then
-            Dim tt As TicketTemplate = CType(e.ClickedItem.Tag, TicketTemplate)
+            Dim tt As TicketTemplate = e.ClickedItem.Tag
             Dim ids As String = ""
             For Each p As Xceed.Grid.DataRow In grdItems.SelectedRows
                 ids &= If(ids = "", "", ",") & p.Cells("itmCode").Value
