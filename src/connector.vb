@@ -33,8 +33,8 @@ Public Class connector
     End Sub
 
     Public Overrides Function GetRightsDefinition() As RightsDefinitions
-        Dim z As New RightsDefinitions("tickets")
-        With z
+        Dim definitions As New RightsDefinitions("tickets")
+        With definitions
             With .AddGroup("ticket_main", "Общее")
                 .AddRight("tick_create", "Создание пакета", "False")
                 .AddRight("tick_journal", "Журнал", "False")
@@ -43,7 +43,7 @@ Public Class connector
                 .AddRight("tick_changetemplate", "Смена шаблона ценника", "False")
             End With
         End With
-        Return z
+        Return definitions
     End Function
 #End Region
 
