@@ -91,9 +91,6 @@ Public Class frmPackPriceList
             End If
         Next
 
-        Erase srcl
-        Erase srco
-        Erase excl
         Return res
     End Function
 
