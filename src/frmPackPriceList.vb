@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.Windows.Forms
-Imports System.Drawing
-Imports Xceed.Grid
-
 ''' <summary>
 ''' Form for one ticket pack. Each grid row's Tag holds the entry's tieID, which deletion and count
 ''' edits use to address the database row.
