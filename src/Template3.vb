@@ -2,7 +2,7 @@ Public Class Template3
     Inherits TicketTemplate
     Public Overrides ReadOnly Property ID As Integer
         Get
-            ' Templates hold IDs 0 to 5, one each; new ones need unused values.
+            ' Each template holds its own ID; a new one needs an unused value.
             Return 1
         End Get
     End Property

@@ -2,7 +2,7 @@ Public Class TemplateList4
     Inherits TicketTemplate
     Public Overrides ReadOnly Property ID As Integer
         Get
-            ' ID 5 is the highest in use; a new template can take 6.
+            ' IDs are not consecutive (Template5 holds 8); a new template needs an unused one.
             Return 5
         End Get
     End Property
