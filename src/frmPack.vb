@@ -237,18 +237,18 @@ Public Class frmPack
             Dim dv As New shop.Devision(c_pack.Devision)
             For Each gd As String In bd.Goods
                 Dim gp As Double = dv.GetWarehousePrice(CInt(gd))
-                Dim askactual As Boolean = False
-                Dim gfr As New shop.GoodData(CInt(gd))
-                If gp = 0 Then gp = gfr.SalePrice
+                Dim actualticket As Boolean = False
+                Dim good As New shop.GoodData(CInt(gd))
+                If gp = 0 Then gp = good.SalePrice
                 If chkIgnoreActual.Checked Then
                     If bd.Barcode.StartsWith("NT") And bd.Barcode.Length = 12 Then
                         Dim pv As Integer = CInt(bd.Barcode.Split("/".ToCharArray).Last)
-                        If pv = gfr.PriceVersion Then
-                            askactual = True
+                        If pv = good.PriceVersion Then
+                            actualticket = True
                         End If
                     End If
                 End If
-                If Not askactual Then
+                If Not actualticket Then
                     bd.Handled = True
                     browser_InsertGood(CInt(gd), 1, c_pack.Devision, False, gp, New shop.ExtInsertGoodInformation)
                 End If
